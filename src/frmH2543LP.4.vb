@@ -335,9 +335,9 @@ NextRowindex:
         mudtAllTenpo.decBHZ_KOSU = mudtAllTenpo.decBHZ_KOSU + udtEditData.decBHZ_KOSU
         mudtAllTenpo.decBHZ_DKEI = mudtAllTenpo.decBHZ_DKEI + udtEditData.decBHZ_DKEI
         mudtAllTenpo.decBHZ_UKEI = mudtAllTenpo.decBHZ_UKEI + udtEditData.decBHZ_UKEI
-        mudtAllTenpo.decBLS_KOSU = udtEditData.decBLS_KOSU
-        mudtAllTenpo.decBLS_DKEI = udtEditData.decBLS_DKEI
-        mudtAllTenpo.decBLS_UKEI = udtEditData.decBLS_UKEI
+        mudtAllTenpo.decBLS_KOSU = mudtAllTenpo.decBLS_KOSU + udtEditData.decBLS_KOSU
+        mudtAllTenpo.decBLS_DKEI = mudtAllTenpo.decBLS_DKEI + udtEditData.decBLS_DKEI
+        mudtAllTenpo.decBLS_UKEI = mudtAllTenpo.decBLS_UKEI + udtEditData.decBLS_UKEI
 
 
         Return strData & strFuncDetail

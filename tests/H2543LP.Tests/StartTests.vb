@@ -44,4 +44,67 @@ Public Class StartTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Start_ReadsTheOptionsOfSNAME999()
+        OnUi(Sub()
+                 ClearRows()
+                 Rows("SNAME(KAISYA, MAIN, SUB, NM, VALUE1, VALUE2)",
+                      New Object() {1, 999, 23, "", 1, 0}, New Object() {1, 999, 27, "", 1, 0}, New Object() {1, 999, 302, "", 1, 2})
+                 StartProgram().Close()
+                 Assert.Equal({False, True}, {gblnUse, gblnInAllTenpo})
+                 Assert.Equal({1, 2}, {gintRound原価, gintRound売価})
+
+                 ClearRows()
+                 StartProgram().Close()
+                 Assert.Equal({True, False}, {gblnUse, gblnInAllTenpo})
+                 Assert.Equal({0, 0}, {gintRound原価, gintRound売価})
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Start_WithoutTheSystemMaster_SaysSoAndFails()
+        OnUi(Sub()
+                 Sql("DELETE FROM SYSTM WHERE KAISYA = :P1", 1)
+                 Try
+                     GetType(ModH2543LP_Main).TypeInitializer.Invoke(Nothing, Nothing)
+                     gobjCommDB.mstrPATH = AppDomain.CurrentDomain.BaseDirectory
+                     gobjCommDB.pfc共通開始(Nothing)
+                     gobjCommDB.pfcDBOpen()
+                     Dim strSeen As String = ""
+                     WhenMessage(Sub(strText) strSeen = strText)
+                     Assert.False(fncStartMain())
+                     Assert.Contains("システムマスター情報の取得に失敗しました", strSeen)
+                     gobjCommDB.mcnnMate.Close()
+                 Finally
+                     Rows("SYSTM(KAISYA, HASU, HAJIME, SIME)", New Object() {1, 0, 3, 31})
+                 End Try
+             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' J7 exit (F1): the staff, level and last CSV folder go back into the settings file.
+    ''' </summary>
+    <Fact>
+    Public Sub Exit_SavesTheSettings()
+        OnUi(Sub()
+                 Dim strSettings As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "初期設定.xml")
+                 Dim strKept As String = File.ReadAllText(strSettings)
+                 Try
+                     File.WriteAllText(strSettings, strKept.Replace("<Xml担当Level>9<", "<Xml担当Level>3<"))
+                     Dim frm As frmH2543LP = StartProgram()
+                     Dim cnn As Oracle.DataAccess.Client.OracleConnection = gobjCommDB.mcnnMate
+                     gstrIniCSV_WRITE_PATHLast = "/tmp/h2543lp-last"
+                     frm.CntFP.cntFkey_Down_Chk(1)
+                     Dim strSaved As String = File.ReadAllText(strSettings)
+                     Assert.Contains("<XmlCSV_WRITE_PATHLast>/tmp/h2543lp-last</XmlCSV_WRITE_PATHLast>", strSaved)
+                     Assert.Contains("<Xml担当者>00001</Xml担当者>", strSaved)
+                     Assert.Contains("<Xml担当Level>3</Xml担当Level>", strSaved)
+                     Assert.Equal(ConnectionState.Closed, cnn.State)
+                     Assert.Null(gobjCommDB)
+                 Finally
+                     File.WriteAllText(strSettings, strKept)
+                 End Try
+             End Sub)
+    End Sub
+
 End Class

@@ -82,6 +82,13 @@ Friend Module TestProgram
                            End Sub, Function(frm) frm.GetType().Name = "MessageBoxForm")
     End Sub
 
+    ''' <summary>
+    ''' Raises a control's event as Windows does, through its protected On... method.
+    ''' </summary>
+    Friend Sub Raise(ByVal ctl As Control, ByVal strOnEvent As String, ByVal e As EventArgs)
+        ctl.GetType().GetMethod(strOnEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(ctl, {e})
+    End Sub
+
     Private mcnnTest As OracleConnection
 
     ''' <summary>
