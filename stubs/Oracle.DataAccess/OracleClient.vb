@@ -79,10 +79,6 @@ Namespace Oracle.DataAccess.Client
             Return New OracleDataReader(MakeCommand().ExecuteReader())
         End Function
 
-        Public Function ExecuteScalar() As Object
-            Return MakeCommand().ExecuteScalar()
-        End Function
-
         Private Function MakeCommand() As NpgsqlCommand
             Dim cmd As New NpgsqlCommand(OracleSql.ToPostgres(CommandText), Connection.Inner)
             cmd.CommandType = CommandType

@@ -5,7 +5,7 @@
 Namespace Frm品番選択
 
     Public Class mFrm品番選択
-        Inherits Form
+        Inherits SuiteControls.frm選択Base
 
         Public Structure B_Data
             Public strCd As String
@@ -29,51 +29,12 @@ Namespace Frm品番選択
         Public mudtGROUP_SET() As G_Data
         Public mstrMakerList As String = ""
         Public mstrBumonList As String = ""
-        Public mblnOutFlag As Boolean
-
-        Public lstItems As CheckedListBox
-        Public btnOK As Button
-        Public btnCancel As Button
 
         ' The item numbers of the list, in its order.
         Private mudtList As New List(Of B_Data)
 
         Public Sub New()
-            Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.ControlBox = False
-            Me.StartPosition = FormStartPosition.CenterScreen
-            Me.Font = New Font(Me.Font.FontFamily, 12)
-            Me.ClientSize = New Size(520, 520)
-
-            ' The buttons on a strip at the foot, the list filling the rest.
-            Dim pnlButtons As New Panel
-            pnlButtons.Dock = DockStyle.Bottom
-            pnlButtons.Height = 56
-
-            btnOK = New Button
-            btnOK.Text = "OK"
-            btnOK.Size = New Size(100, 40)
-            btnOK.Location = New Point(290, 8)
-            AddHandler btnOK.Click, AddressOf btnOK_Click
-            pnlButtons.Controls.Add(btnOK)
-
-            btnCancel = New Button
-            btnCancel.Text = "キャンセル"
-            btnCancel.Size = New Size(120, 40)
-            btnCancel.Location = New Point(394, 8)
-            AddHandler btnCancel.Click, AddressOf btnCancel_Click
-            pnlButtons.Controls.Add(btnCancel)
-
-            lstItems = New CheckedListBox
-            lstItems.Dock = DockStyle.Fill
-            lstItems.CheckOnClick = True
-            lstItems.IntegralHeight = False
-
-            Me.Controls.Add(lstItems)
-            Me.Controls.Add(pnlButtons)
-
-            Me.AcceptButton = btnOK
-            Me.CancelButton = btnCancel
+            MyBase.New(520)
         End Sub
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
@@ -117,7 +78,7 @@ Namespace Frm品番選択
             Return False
         End Function
 
-        Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Protected Overrides Sub subTicks_Set()
             Dim intI As Integer
             mintBumon_Max = mudtList.Count
             ReDim mudtBUMON_SET(mintBumon_Max - 1)
@@ -125,13 +86,6 @@ Namespace Frm品番選択
                 mudtBUMON_SET(intI) = mudtList(intI)
                 mudtBUMON_SET(intI).blnBSEL = lstItems.GetItemChecked(intI)
             Next
-            mblnOutFlag = True
-            Me.DialogResult = DialogResult.OK
-        End Sub
-
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs)
-            mblnOutFlag = False
-            Me.DialogResult = DialogResult.Cancel
         End Sub
 
     End Class

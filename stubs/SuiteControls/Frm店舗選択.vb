@@ -5,7 +5,7 @@
 Namespace Frm店舗選択
 
     Public Class mFrm店舗選択
-        Inherits Form
+        Inherits SuiteControls.frm選択Base
 
         Public Structure T_Data
             Public intCd As Integer
@@ -24,51 +24,12 @@ Namespace Frm店舗選択
         Public mintTenpo_E As Integer
         Public mintTenpo_Max As Integer
         Public mudtTENPO_SET() As T_Data
-        Public mblnOutFlag As Boolean
-
-        Public lstItems As CheckedListBox
-        Public btnOK As Button
-        Public btnCancel As Button
 
         ' The stores of the list, in its order, while the picker is shown.
         Private mudtList As New List(Of T_Data)
 
         Public Sub New()
-            Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.ControlBox = False
-            Me.StartPosition = FormStartPosition.CenterScreen
-            Me.Font = New Font(Me.Font.FontFamily, 12)
-            Me.ClientSize = New Size(420, 520)
-
-            ' The buttons on a strip at the foot, the list filling the rest.
-            Dim pnlButtons As New Panel
-            pnlButtons.Dock = DockStyle.Bottom
-            pnlButtons.Height = 56
-
-            btnOK = New Button
-            btnOK.Text = "OK"
-            btnOK.Size = New Size(100, 40)
-            btnOK.Location = New Point(190, 8)
-            AddHandler btnOK.Click, AddressOf btnOK_Click
-            pnlButtons.Controls.Add(btnOK)
-
-            btnCancel = New Button
-            btnCancel.Text = "キャンセル"
-            btnCancel.Size = New Size(120, 40)
-            btnCancel.Location = New Point(294, 8)
-            AddHandler btnCancel.Click, AddressOf btnCancel_Click
-            pnlButtons.Controls.Add(btnCancel)
-
-            lstItems = New CheckedListBox
-            lstItems.Dock = DockStyle.Fill
-            lstItems.CheckOnClick = True
-            lstItems.IntegralHeight = False
-
-            Me.Controls.Add(lstItems)
-            Me.Controls.Add(pnlButtons)
-
-            Me.AcceptButton = btnOK
-            Me.CancelButton = btnCancel
+            MyBase.New(420)
         End Sub
 
         ' Each time the picker is shown, the stores are read into the list afresh.
@@ -111,7 +72,7 @@ Namespace Frm店舗選択
             Return False
         End Function
 
-        Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Protected Overrides Sub subTicks_Set()
             Dim intI As Integer
             mintTenpo_Max = mudtList.Count
             ReDim mudtTENPO_SET(mintTenpo_Max - 1)
@@ -119,13 +80,6 @@ Namespace Frm店舗選択
                 mudtTENPO_SET(intI) = mudtList(intI)
                 mudtTENPO_SET(intI).blnTSEL = lstItems.GetItemChecked(intI)
             Next
-            mblnOutFlag = True
-            Me.DialogResult = DialogResult.OK
-        End Sub
-
-        Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs)
-            mblnOutFlag = False
-            Me.DialogResult = DialogResult.Cancel
         End Sub
 
     End Class
