@@ -36,20 +36,12 @@ Public Class ExportTests
     End Sub
 
     ''' <summary>
-    ''' Starts the program with the sales period ending 2026/11/30 and every other condition left.
-    ''' </summary>
-    Private Shared Function Start() As frmH2543LP
-        Dim frm As frmH2543LP = StartProgram()
-        frm.txt売上期間.Text = "2026/11/30"
-        Return frm
-    End Function
-
-    ''' <summary>
-    ''' Presses F12 and answers the save dialog with a temporary .csv file; returns the file's lines,
-    ''' or Nothing when no file was written.
+    ''' With the sales period ending 2026/11/30, presses F12 and answers the save dialog with a
+    ''' temporary .csv file; returns the file's lines, or Nothing when no file was written.
     ''' </summary>
     Private Function Export(ByVal frm As frmH2543LP, Optional ByVal answer As DialogResult = DialogResult.OK) As String()
         Dim strPath As String = Path.Combine(Path.GetTempPath(), "H2543LP_ExportTests.csv")
+        frm.txt売上期間.Text = "2026/11/30"
         File.Delete(strPath)
         mlstMessages.Clear()
         mblnAsked = False
@@ -138,17 +130,12 @@ Public Class ExportTests
             ",2026/10/10,3,2,66.6667%,66.6667%,1,26.0" &
             ",2026/10/10,4,1,25.0000%,25.0000%,3,156.0" &
             ",2026/10/10,7,3,42.8571%,42.8571%,4,69.3"
-        OnUi(Sub()
-                 SalesData()
-                 Dim frm As frmH2543LP = Start()
-                 Try
-                     Dim lines() As String = Export(frm)
-                     Assert.Equal({TITLE, "", HEAD_STORES, HEAD_NAMES, strRed, strBlue, strPants}.Concat(mstrTotals), lines)
-                     Assert.Contains("ファイルを出力しました。", mlstMessages)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+        SalesData()
+        WithProgram(Sub(frm)
+                        Dim lines() As String = Export(frm)
+                        Assert.Equal({TITLE, "", HEAD_STORES, HEAD_NAMES, strRed, strBlue, strPants}.Concat(mstrTotals), lines)
+                        Assert.Contains("ファイルを出力しました。", mlstMessages)
+                    End Sub)
     End Sub
 
     <Fact>
@@ -167,16 +154,11 @@ Public Class ExportTests
             ",2026/10/10,3,2,66.6667%,66.6667%,1,26.0" &
             ",2026/10/10,4,1,25.0000%,25.0000%,3,156.0" &
             ",2026/10/10,7,3,42.8571%,42.8571%,4,69.3"
-        OnUi(Sub()
-                 SalesData()
-                 Dim frm As frmH2543LP = Start()
-                 Try
-                     frm.rbn_品番.Checked = True
-                     Assert.Equal({TITLE, "", HEAD_STORES, HEAD_NAMES, strShirts, strPants}.Concat(mstrTotals), Export(frm))
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+        SalesData()
+        WithProgram(Sub(frm)
+                        frm.rbn_品番.Checked = True
+                        Assert.Equal({TITLE, "", HEAD_STORES, HEAD_NAMES, strShirts, strPants}.Concat(mstrTotals), Export(frm))
+                    End Sub)
     End Sub
 
     <Theory>
@@ -184,90 +166,70 @@ Public Class ExportTests
     <InlineData(1, "D002")>
     <InlineData(2, "D001|D002")>
     Public Sub OutputTarget_PicksProductsByStock(ByVal intTarget As Integer, ByVal strItems As String)
-        OnUi(Sub()
-                 Masters()
-                 ' D001 bought 3 sold 1 (stock 2); D002 bought 2 sold 2 (stock 0).
-                 Rows("SYOHN(KAISYA, TENPO, CD, NM, HINBAN, COLONO, SIZENO, SSDATE)",
-                      R(1, 1, JAN_S1, "ソックス", "D001", 3, 1, 20261001), R(1, 1, JAN_S2, "タイツ", "D002", 3, 1, 20261001))
-                 Rows("SITZM(KAISYA, TENPO, JAN, S_DATE, KUBN, KOSU, DKEI, UKEI)",
-                      R(1, 1, JAN_S1, 20261001, 1, 3, 900, 1500), R(1, 1, JAN_S2, 20261001, 1, 2, 600, 1000))
-                 Rows("URTZM(KAISYA, TENPO, JAN, S_DATE, KUBN, DELDATE, KOSU, DKEI, UKEI, URKEI)",
-                      R(1, 1, JAN_S1, 20261101, 1, 0, 1, 300, 500, 500), R(1, 1, JAN_S2, 20261101, 1, 0, 2, 600, 1000, 1000))
-                 Dim frm As frmH2543LP = Start()
-                 Try
-                     Dim rbnTargets() As RadioButton = {frm.rbn_在庫あり, frm.rbn_在庫なし, frm.rbn_すべて}
-                     rbnTargets(intTarget).Checked = True
-                     Dim lines() As String = Export(frm)
-                     Assert.Equal(strItems.Split("|"c), lines.Skip(4).Take(lines.Length - 8).Select(Function(s) s.Split(","c)(0)))
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+        Masters()
+        ' D001 bought 3 sold 1 (stock 2); D002 bought 2 sold 2 (stock 0).
+        Rows("SYOHN(KAISYA, TENPO, CD, NM, HINBAN, COLONO, SIZENO, SSDATE)",
+             R(1, 1, JAN_S1, "ソックス", "D001", 3, 1, 20261001), R(1, 1, JAN_S2, "タイツ", "D002", 3, 1, 20261001))
+        Rows("SITZM(KAISYA, TENPO, JAN, S_DATE, KUBN, KOSU, DKEI, UKEI)",
+             R(1, 1, JAN_S1, 20261001, 1, 3, 900, 1500), R(1, 1, JAN_S2, 20261001, 1, 2, 600, 1000))
+        Rows("URTZM(KAISYA, TENPO, JAN, S_DATE, KUBN, DELDATE, KOSU, DKEI, UKEI, URKEI)",
+             R(1, 1, JAN_S1, 20261101, 1, 0, 1, 300, 500, 500), R(1, 1, JAN_S2, 20261101, 1, 0, 2, 600, 1000, 1000))
+        WithProgram(Sub(frm)
+                        Dim rbnTargets() As RadioButton = {frm.rbn_在庫あり, frm.rbn_在庫なし, frm.rbn_すべて}
+                        rbnTargets(intTarget).Checked = True
+                        Dim lines() As String = Export(frm)
+                        Assert.Equal(strItems.Split("|"c), lines.Skip(4).Take(lines.Length - 8).Select(Function(s) s.Split(","c)(0)))
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub NoProducts_ShowsNoDataAndAsksForNoFile()
-        OnUi(Sub()
-                 Masters()
-                 Dim frm As frmH2543LP = Start()
-                 Try
-                     Dim strSeen As String = ""
-                     WhenMessage(Sub(strText) strSeen = strText)
-                     Assert.Null(Export(frm))
-                     Assert.Contains("対象データが存在しません。", strSeen)
-                     Assert.False(mblnAsked)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+        Masters()
+        WithProgram(Sub(frm)
+                        Dim strSeen As String = ""
+                        WhenMessage(Sub(strText) strSeen = strText)
+                        Assert.Null(Export(frm))
+                        Assert.Contains("対象データが存在しません。", strSeen)
+                        Assert.False(mblnAsked)
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub CancelInSaveDialog_ShowsMessage22AndWritesNothing()
-        OnUi(Sub()
-                 SalesData()
-                 Dim frm As frmH2543LP = Start()
-                 Try
-                     Assert.Null(Export(frm, DialogResult.Cancel))
-                     Assert.True(mblnAsked)
-                     Assert.Contains("キャンセルされました。", mlstMessages)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+        SalesData()
+        WithProgram(Sub(frm)
+                        Assert.Null(Export(frm, DialogResult.Cancel))
+                        Assert.True(mblnAsked)
+                        Assert.Contains("キャンセルされました。", mlstMessages)
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub EdgeFigures_LeaveEmptyFieldsAndShowUndatedStockAlone()
-        OnUi(Sub()
-                 ' No stocktakes, so stock counts every movement. C001 in store 1 only, marked down
-                 ' on 10/01 before it came in: bought 3 on 10/10, sold 1 on 10/20. C002: store 1
-                 ' bought 2 and moved them out; store 2 has no first-stocking date and only a counted
-                 ' stock of 4 dated 0 (a store with no stocktake takes the stock dated 0).
-                 Masters()
-                 Rows("SYOHN(KAISYA, TENPO, CD, NM, HINBAN, COLONO, SIZENO, SSDATE)",
-                      R(1, 1, JAN_S1, "ソックス", "C001", 3, 2, 20261010),
-                      R(1, 1, JAN_S2, "タイツ", "C002", 3, 1, 20261005), R(1, 2, JAN_S2, "タイツ", "C002", 3, 1, 0))
-                 Rows("BAISJ_M2(KAISYA, TENPO, JAN, SDATE)", R(1, 1, JAN_S1, 20261001))
-                 Rows("SITZM(KAISYA, TENPO, JAN, S_DATE, KUBN, KOSU, DKEI, UKEI)",
-                      R(1, 1, JAN_S1, 20261010, 1, 3, 900, 1500), R(1, 1, JAN_S2, 20261005, 1, 2, 600, 1000))
-                 Rows("IDOTZ(KAISYA, TENPO, JAN, S_DATE, KUBN, KOSU, DKEI, UKEI)", R(1, 1, JAN_S2, 20261015, 51, -2, -600, -1000))
-                 Rows("URTZM(KAISYA, TENPO, JAN, S_DATE, KUBN, DELDATE, KOSU, DKEI, UKEI, URKEI)", R(1, 1, JAN_S1, 20261020, 1, 0, 1, 300, 500, 500))
-                 Rows("ZAITZ(KAISYA, TENPO, JAN, S_DATE, TAKOSU, TADKEI, TAUKEI)", R(1, 2, JAN_S2, 0, 4, 1200, 2000))
-                 Dim frm As frmH2543LP = Start()
-                 Try
-                     Dim lines() As String = Export(frm)
-                     Assert.Equal(10, lines.Length)
-                     ' C001 store 1: nothing in stock or sold by the markdown, so no ﾌﾟﾛﾊﾟｰ rate; 1/3,
-                     ' 2/1*52 days. Store 2 does not carry it: no date, stock 0.
-                     Assert.Equal("C001,ソックス,黒,L,2026/10/10,3,1,,33.3333%,2,104.0,,,,,,0,,2026/10/10,3,1,,33.3333%,2,104.0", lines(4))
-                     ' C002 store 1: 投入 0, so both rates empty, and no sales, so no days. Store 2:
-                     ' only its stock 4. All stores: dated 10/05, 投入 4, 0/4 twice, no days.
-                     Assert.Equal("C002,タイツ,黒,M,2026/10/05,0,0,,,0,,,,,,,4,,2026/10/05,4,0,0.0000%,0.0000%,4,", lines(5))
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+        ' No stocktakes, so stock counts every movement. C001 in store 1 only, marked down
+        ' on 10/01 before it came in: bought 3 on 10/10, sold 1 on 10/20. C002: store 1
+        ' bought 2 and moved them out; store 2 has no first-stocking date and only a counted
+        ' stock of 4 dated 0 (a store with no stocktake takes the stock dated 0).
+        Masters()
+        Rows("SYOHN(KAISYA, TENPO, CD, NM, HINBAN, COLONO, SIZENO, SSDATE)",
+             R(1, 1, JAN_S1, "ソックス", "C001", 3, 2, 20261010),
+             R(1, 1, JAN_S2, "タイツ", "C002", 3, 1, 20261005), R(1, 2, JAN_S2, "タイツ", "C002", 3, 1, 0))
+        Rows("BAISJ_M2(KAISYA, TENPO, JAN, SDATE)", R(1, 1, JAN_S1, 20261001))
+        Rows("SITZM(KAISYA, TENPO, JAN, S_DATE, KUBN, KOSU, DKEI, UKEI)",
+             R(1, 1, JAN_S1, 20261010, 1, 3, 900, 1500), R(1, 1, JAN_S2, 20261005, 1, 2, 600, 1000))
+        Rows("IDOTZ(KAISYA, TENPO, JAN, S_DATE, KUBN, KOSU, DKEI, UKEI)", R(1, 1, JAN_S2, 20261015, 51, -2, -600, -1000))
+        Rows("URTZM(KAISYA, TENPO, JAN, S_DATE, KUBN, DELDATE, KOSU, DKEI, UKEI, URKEI)", R(1, 1, JAN_S1, 20261020, 1, 0, 1, 300, 500, 500))
+        Rows("ZAITZ(KAISYA, TENPO, JAN, S_DATE, TAKOSU, TADKEI, TAUKEI)", R(1, 2, JAN_S2, 0, 4, 1200, 2000))
+        WithProgram(Sub(frm)
+                        Dim lines() As String = Export(frm)
+                        Assert.Equal(10, lines.Length)
+                        ' C001 store 1: nothing in stock or sold by the markdown, so no ﾌﾟﾛﾊﾟｰ rate; 1/3,
+                        ' 2/1*52 days. Store 2 does not carry it: no date, stock 0.
+                        Assert.Equal("C001,ソックス,黒,L,2026/10/10,3,1,,33.3333%,2,104.0,,,,,,0,,2026/10/10,3,1,,33.3333%,2,104.0", lines(4))
+                        ' C002 store 1: 投入 0, so both rates empty, and no sales, so no days. Store 2:
+                        ' only its stock 4. All stores: dated 10/05, 投入 4, 0/4 twice, no days.
+                        Assert.Equal("C002,タイツ,黒,M,2026/10/05,0,0,,,0,,,,,,,4,,2026/10/05,4,0,0.0000%,0.0000%,4,", lines(5))
+                    End Sub)
     End Sub
 
 End Class

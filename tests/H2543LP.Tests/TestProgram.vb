@@ -56,6 +56,20 @@ Friend Module TestProgram
     End Function
 
     ''' <summary>
+    ''' Starts the program on the UI thread, hands its window to body and ends the program after.
+    ''' </summary>
+    Friend Sub WithProgram(ByVal body As Action(Of frmH2543LP))
+        OnUi(Sub()
+                 Dim frm As frmH2543LP = StartProgram()
+                 Try
+                     body(frm)
+                 Finally
+                     frm.Close()
+                 End Try
+             End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Answers the next window of type T that opens (a modal one included) with answer.
     ''' </summary>
     Friend Sub WhenShown(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal match As Func(Of T, Boolean) = Nothing)
