@@ -112,32 +112,29 @@ Public Class ConditionTests
 
     <Fact>
     Public Sub Settings_OKStoresThePrinter_CancelChangesNothing()
-        OnUi(Sub()
-                 Dim strDefinition As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "H2543LP_商品消化率CSV出力.xml")
-                 Dim frm As frmH2543LP = StartProgram()
-                 Try
-                     WhenShown(Of frmH2543LP_設定)(Sub(dlg)
-                                                     dlg.lstPrinter.Items.Add("PDF")
-                                                     dlg.lstPrinter.SelectedItem = "PDF"
-                                                     dlg.btnCancel.PerformClick()
-                                                 End Sub)
-                     frm.CntFP.cntFkey_Down_Chk(17)
-                     Assert.DoesNotContain("<Xmlプリンター>PDF<", File.ReadAllText(strDefinition, Text.Encoding.GetEncoding("Shift_JIS")))
-
-                     WhenShown(Of frmH2543LP_設定)(Sub(dlg)
-                                                     dlg.lstPrinter.Items.Add("PDF")
-                                                     dlg.lstPrinter.SelectedItem = "PDF"
-                                                     dlg.btnOK.PerformClick()
-                                                 End Sub)
-                     frm.CntFP.cntFkey_Down_Chk(17)
-                     Assert.Contains("<Xmlプリンター>PDF</Xmlプリンター>", File.ReadAllText(strDefinition, Text.Encoding.GetEncoding("Shift_JIS")))
-                     Assert.Equal("PDF", frm.CntHP.mcntHP_NAME(11))
-                     Assert.Same(frm.txt売上期間, frm.ActiveControl)
-                 Finally
-                     frm.Close()
-                     File.Delete(strDefinition)
-                 End Try
-             End Sub)
+        Dim strDefinition As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "H2543LP_商品消化率CSV出力.xml")
+        Try
+            WithProgram(Sub(frm)
+                            ' Opens 設定 (F17), chooses the printer "PDF" and presses OK or キャンセル;
+                            ' gives the screen definition file as it stands after.
+                            Dim fncChoosePDF As Func(Of Boolean, String) =
+                                Function(blnOK)
+                                    WhenShown(Of frmH2543LP_設定)(Sub(dlg)
+                                                                    dlg.lstPrinter.Items.Add("PDF")
+                                                                    dlg.lstPrinter.SelectedItem = "PDF"
+                                                                    If blnOK Then dlg.btnOK.PerformClick() Else dlg.btnCancel.PerformClick()
+                                                                End Sub)
+                                    frm.CntFP.cntFkey_Down_Chk(17)
+                                    Return File.ReadAllText(strDefinition, Text.Encoding.GetEncoding("Shift_JIS"))
+                                End Function
+                            Assert.DoesNotContain("<Xmlプリンター>PDF<", fncChoosePDF(False))
+                            Assert.Contains("<Xmlプリンター>PDF</Xmlプリンター>", fncChoosePDF(True))
+                            Assert.Equal("PDF", frm.CntHP.mcntHP_NAME(11))
+                            Assert.Same(frm.txt売上期間, frm.ActiveControl)
+                        End Sub)
+        Finally
+            File.Delete(strDefinition)
+        End Try
     End Sub
 
 End Class
