@@ -315,6 +315,7 @@ Partial Public Class frmH2543LP
                 If mblnDoubleAction Then Exit Sub       '2度押し禁止
 
                 If fnc検索条件チェック() = False Then Exit Sub     '検索条件入力チェック
+                mblnDoubleAction = True
 
                 ' Refresh makes the busy cursor and message visible before the long work runs on
                 ' the UI thread.
@@ -339,6 +340,7 @@ Partial Public Class frmH2543LP
                 ' The settings dialog is modal, and the key panel and focus are restored only
                 ' after it closes.
                 frm.ShowDialog()
+                frm.Dispose()
                 frm = Nothing
 
                 Call CntFP.cntsubFP_Disp(1)

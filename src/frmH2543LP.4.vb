@@ -272,9 +272,9 @@ NextRowindex:
             .decBHZ_KOSU = .decBHZ_KOSU + udtEditData.decBHZ_KOSU
             .decBHZ_DKEI = .decBHZ_DKEI + udtEditData.decBHZ_DKEI
             .decBHZ_UKEI = .decBHZ_UKEI + udtEditData.decBHZ_UKEI
-            .decBLS_KOSU = udtEditData.decBLS_KOSU
-            .decBLS_DKEI = udtEditData.decBLS_DKEI
-            .decBLS_UKEI = udtEditData.decBLS_UKEI
+            .decBLS_KOSU = .decBLS_KOSU + udtEditData.decBLS_KOSU
+            .decBLS_DKEI = .decBLS_DKEI + udtEditData.decBLS_DKEI
+            .decBLS_UKEI = .decBLS_UKEI + udtEditData.decBLS_UKEI
         End With
 
         'intTenpoIndex=1は商品毎の先頭行のため改めて初期化

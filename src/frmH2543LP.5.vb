@@ -64,11 +64,9 @@ Partial Public Class frmH2543LP
         mudtAllTotal.decBHZ_KOSU = mudtAllTotal.decBHZ_KOSU + mudtAllTenpo.decBHZ_KOSU
         mudtAllTotal.decBHZ_DKEI = mudtAllTotal.decBHZ_DKEI + mudtAllTenpo.decBHZ_DKEI
         mudtAllTotal.decBHZ_UKEI = mudtAllTotal.decBHZ_UKEI + mudtAllTenpo.decBHZ_UKEI
-        ' The BLS fields are assigned, not added. After every call the overall total holds the
-        ' figures of the last store passed in.
-        mudtAllTotal.decBLS_KOSU = mudtAllTenpo.decBLS_KOSU
-        mudtAllTotal.decBLS_DKEI = mudtAllTenpo.decBLS_DKEI
-        mudtAllTotal.decBLS_UKEI = mudtAllTenpo.decBLS_UKEI
+        mudtAllTotal.decBLS_KOSU = mudtAllTotal.decBLS_KOSU + mudtAllTenpo.decBLS_KOSU
+        mudtAllTotal.decBLS_DKEI = mudtAllTotal.decBLS_DKEI + mudtAllTenpo.decBLS_DKEI
+        mudtAllTotal.decBLS_UKEI = mudtAllTotal.decBLS_UKEI + mudtAllTenpo.decBLS_UKEI
 
         ' Returns the incoming text with this row appended, and strData itself is left as passed.
         ' Each call adds into mudtAllTotal, so calling twice for the same store counts it twice.

@@ -276,19 +276,23 @@ Partial Public Class frmH2543LP
 
         Catch objException As Exception
             gobjCommDB.psbログ出力ERR(gstrPGMID, ",データ検索SQL 異常終了", Nothing)
+            ocmdSQL.Dispose()
             Return False
         End Try
 
         '================================================================================
         '集計ワークへ書き込み
         '================================================================================
-        subMainDataTable_Set()
-        gdtbMain.Load(odtrRead, LoadOption.OverwriteChanges)
-        odtrRead.Close()
-
-        If Not odtrRead Is Nothing Then
+        Try
+            subMainDataTable_Set()
+            gdtbMain.Load(odtrRead, LoadOption.OverwriteChanges)
             odtrRead.Close()
-        End If
+        Finally
+            If Not odtrRead Is Nothing Then
+                odtrRead.Close()
+            End If
+            ocmdSQL.Dispose()
+        End Try
 
         '================================================================================
         '対象データがない場合、メッセージ

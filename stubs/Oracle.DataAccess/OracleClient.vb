@@ -79,6 +79,10 @@ Namespace Oracle.DataAccess.Client
             Return New OracleDataReader(MakeCommand().ExecuteReader())
         End Function
 
+        ' Holds nothing to release: each call makes its own Npgsql command, done with once its reader is closed.
+        Public Sub Dispose()
+        End Sub
+
         Private Function MakeCommand() As NpgsqlCommand
             Dim cmd As New NpgsqlCommand(OracleSql.ToPostgres(CommandText), Connection.Inner)
             cmd.CommandType = CommandType
