@@ -98,7 +98,7 @@ Partial Public Class frmH2543LP
             Else
                 wkStr = wkStr & ",,"
             End If
-            wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm1.Trim   '先頭  
+            wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm1.Trim   '先頭  
             wkStr = wkStr & ","
             ' The "&" operator binds more loosely than "+", so the three counts are summed before
             ' the result is appended. For example, purchases 10, transfers 3 and losses 1 write
@@ -114,7 +114,7 @@ Partial Public Class frmH2543LP
         ' The overall total block follows the last store block and uses the same seven-column
         ' step. It is always written, even when there are no store blocks.
         wkStr = wkStr & ",,"
-        wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm1.Trim   '先頭  
+        wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm1.Trim   '先頭  
         wkStr = wkStr & ","
         wkStr = wkStr & mudtAllTotal.decSIR_KOSU + mudtAllTotal.decIDO_KOSU + mudtAllTotal.decLOS_KOSU
         wkStr = wkStr & ","
@@ -134,7 +134,7 @@ Partial Public Class frmH2543LP
             Else
                 wkStr = wkStr & ",,"
             End If
-            wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm2.Trim   '先頭  
+            wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm2.Trim   '先頭  
             wkStr = wkStr & ","
             wkStr = wkStr & mudtTenpoTotal(lngCnt).decSIR_UKEI + mudtTenpoTotal(lngCnt).decIDO_UKEI + mudtTenpoTotal(lngCnt).decLOS_UKEI
             wkStr = wkStr & ","
@@ -145,7 +145,7 @@ Partial Public Class frmH2543LP
         Next
 
         wkStr = wkStr & ",,"
-        wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm2.Trim   '先頭  
+        wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm2.Trim   '先頭  
         wkStr = wkStr & ","
         wkStr = wkStr & mudtAllTotal.decSIR_UKEI + mudtAllTotal.decIDO_UKEI + mudtAllTotal.decLOS_UKEI
         wkStr = wkStr & ","
@@ -163,7 +163,7 @@ Partial Public Class frmH2543LP
             Else
                 wkStr = wkStr & ",,"
             End If
-            wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm3.Trim   '先頭  
+            wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm3.Trim   '先頭  
             wkStr = wkStr & ","
             wkStr = wkStr & mudtTenpoTotal(lngCnt).decSIR_DKEI + mudtTenpoTotal(lngCnt).decIDO_DKEI + mudtTenpoTotal(lngCnt).decLOS_DKEI
             wkStr = wkStr & ","
@@ -173,7 +173,7 @@ Partial Public Class frmH2543LP
 
         Next
         wkStr = wkStr & ",,"
-        wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm3.Trim   '先頭  
+        wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm3.Trim   '先頭  
         wkStr = wkStr & ","
         wkStr = wkStr & mudtAllTotal.decSIR_DKEI + mudtAllTotal.decIDO_DKEI + mudtAllTotal.decLOS_DKEI
         wkStr = wkStr & ","
@@ -194,7 +194,7 @@ Partial Public Class frmH2543LP
                 ' rows.
                 wkStr = wkStr & ",,,,,"
             End If
-            wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm4.Trim   '売上期間累計  
+            wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm4.Trim   '売上期間累計  
             wkStr = wkStr & ",,"
             ' The subtraction likewise runs before concatenation. For example, a period cumulative
             ' of 5000 and a sales amount of 1200 write 3800.
@@ -204,7 +204,7 @@ Partial Public Class frmH2543LP
         ' As with the store blocks, five commas keep the overall cumulative label in the
         ' seven-column step.
         wkStr = wkStr & ",,,,,"
-        wkStr = wkStr & gudt帳票ヘッダー項目Data(3).mstrHeaderNm4.Trim   '売上期間累計  
+        wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm4.Trim   '売上期間累計  
         wkStr = wkStr & ",,"
         wkStr = wkStr & mudtAllTotal.decURI_KIKAN_URKEI - mudtAllTotal.decURI_DKEI
         gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkStr)
@@ -333,13 +333,13 @@ Partial Public Class frmH2543LP
         ' The four fixed column names appear only once, at the start of the line.
         If strHeaderLine = "" Then
             '２行目
-            strTemp = strTemp & gudt帳票ヘッダー項目Data(1).mstrHeaderNm1.Trim   '先頭  
-            strTemp = strTemp & "," & gudt帳票ヘッダー項目Data(1).mstrHeaderNm2.Trim
-            strTemp = strTemp & "," & gudt帳票ヘッダー項目Data(1).mstrHeaderNm3.Trim
-            strTemp = strTemp & "," & gudt帳票ヘッダー項目Data(1).mstrHeaderNm4.Trim
+            strTemp = strTemp & gudt帳票ヘッダー項目Data(eHeader.ヘッダーA).mstrHeaderNm1.Trim   '先頭  
+            strTemp = strTemp & "," & gudt帳票ヘッダー項目Data(eHeader.ヘッダーA).mstrHeaderNm2.Trim
+            strTemp = strTemp & "," & gudt帳票ヘッダー項目Data(eHeader.ヘッダーA).mstrHeaderNm3.Trim
+            strTemp = strTemp & "," & gudt帳票ヘッダー項目Data(eHeader.ヘッダーA).mstrHeaderNm4.Trim
         End If
 
-        With gudt帳票ヘッダー項目Data(2)
+        With gudt帳票ヘッダー項目Data(eHeader.ヘッダーB)
             '２行目
             strTemp = strTemp & "," & .mstrHeaderNm1.Trim
             strTemp = strTemp & "," & .mstrHeaderNm2.Trim
@@ -434,8 +434,8 @@ Partial Public Class frmH2543LP
 
             '-----ダミーremark禁止-----
             'ファンクションキーの使用可否をコピー
-            For intCnt = 1 To 24
-                ' blnFkeyUse must have an upper bound of at least 24. Index 0 is not copied.
+            For intCnt = 1 To C_MAX_Fkey
+                ' blnFkeyUse must have an upper bound of at least C_MAX_Fkey. Index 0 is not copied.
                 blnFkeyUse(intCnt) = .mcntFPintF_FUNC(intCnt)
             Next
 
@@ -473,28 +473,28 @@ Partial Public Class frmH2543LP
         With Me
             ' Radio group 2 supplies the output-unit texts and group 1 the output-target texts.
             ' The order of mstrchkNm1 to Nm3 fixes which button gets which text.
-            .lbl出力単位.Text = gudtラジオボックス項目Data(2).mstrGbxNm.Trim
-            .rbn_商品コード.Text = gudtラジオボックス項目Data(2).mstrchkNm1.Trim
-            .rbn_品番.Text = gudtラジオボックス項目Data(2).mstrchkNm2.Trim
+            .lbl出力単位.Text = gudtラジオボックス項目Data(ctl_rdo_Dat.出力単位).mstrGbxNm.Trim
+            .rbn_商品コード.Text = gudtラジオボックス項目Data(ctl_rdo_Dat.出力単位).mstrchkNm1.Trim
+            .rbn_品番.Text = gudtラジオボックス項目Data(ctl_rdo_Dat.出力単位).mstrchkNm2.Trim
 
-            .lbl出力対象.Text = gudtラジオボックス項目Data(1).mstrGbxNm.Trim
-            .rbn_在庫あり.Text = gudtラジオボックス項目Data(1).mstrchkNm1.Trim
-            .rbn_在庫なし.Text = gudtラジオボックス項目Data(1).mstrchkNm2.Trim
-            .rbn_すべて.Text = gudtラジオボックス項目Data(1).mstrchkNm3.Trim
+            .lbl出力対象.Text = gudtラジオボックス項目Data(ctl_rdo_Dat.出力対象).mstrGbxNm.Trim
+            .rbn_在庫あり.Text = gudtラジオボックス項目Data(ctl_rdo_Dat.出力対象).mstrchkNm1.Trim
+            .rbn_在庫なし.Text = gudtラジオボックス項目Data(ctl_rdo_Dat.出力対象).mstrchkNm2.Trim
+            .rbn_すべて.Text = gudtラジオボックス項目Data(ctl_rdo_Dat.出力対象).mstrchkNm3.Trim
 
-            .lbl売上期間.Text = gudt項目Data(3).mstrName.Trim
-            .lbl店舗.Text = gudt項目Data(1).mstrName.Trim
-            .lbl品番.Text = gudt項目Data(16).mstrName.Trim
+            .lbl売上期間.Text = gudt項目Data(C_日付).mstrName.Trim
+            .lbl店舗.Text = gudt項目Data(C_店舗).mstrName.Trim
+            .lbl品番.Text = gudt項目Data(C_品番).mstrName.Trim
 
         End With
 
         '検索条件　設定
         With Me
-            ' Each Tag is the index into gudt項目Data whose name labels the same condition above (3
-            ' period, 1 store, 16 item number). Tag and label index must be changed together.
-            .txt売上期間.Tag = 3
-            .btn選択_店舗.Tag = 1
-            .btn選択_品番.Tag = 16
+            ' Each Tag is the index into gudt項目Data whose name labels the same condition above (C_日付
+            ' period, C_店舗 store, C_品番 item number). Tag and label index must be changed together.
+            .txt売上期間.Tag = C_日付
+            .btn選択_店舗.Tag = C_店舗
+            .btn選択_品番.Tag = C_品番
 
         End With
 

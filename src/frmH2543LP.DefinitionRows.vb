@@ -311,8 +311,8 @@ Partial Public Class frmH2543LP
             '初期値（自）(16)
             '初期値（至）(17)
             '文字項目でも数字として扱えるものは数字に変換
-            If intI = 16 Then
-                ' The branch keys on the array slot, not on the item kind. Slot 16 alone keeps its
+            If intI = C_品番 Then
+                ' The branch keys on the array slot, not on the item kind. Slot C_品番 alone keeps its
                 ' default range as text and leaves the Long range fields unset. An item moved to
                 ' another slot would have its values go through CLng.
                 .mstrInitFrom = strData(13)

@@ -16,10 +16,10 @@ Partial Public Class frmH2543LP
     ''' <summary>
     ''' Indexes 1 to 24 match the function keys; index 0 is not used.
     ''' </summary>
-    Private mblnFkeyUse(24) As Boolean
+    Private mblnFkeyUse(C_MAX_Fkey) As Boolean
 
     '9999/12/31を簡単に入力にするため------------
-    Private mctrlKey(99) As Control                                 'KeyPress使用の為
+    Private mctrlKey(C_MAX_項目) As Control                                 'KeyPress使用の為
     '-------------------------------------------
 
     Private mblnDoubleAction As Boolean = False                     '2度押し禁止フラグ
@@ -101,9 +101,10 @@ Partial Public Class frmH2543LP
 
         mstrCommand = Command()      '2018.06.19
 
-        ' The screen definition must be read before gudt項目Data(0) is used for the header title.
+        ' The screen definition must be read before its title slot in gudt項目Data is used for the header
+        ' title.
         subXml_画面定義_Read()
-        gHeaderTitle = gudt項目Data(0).mstrMemo1.TrimEnd()
+        gHeaderTitle = gudt項目Data(ctl_lbl_Dat.タイトル).mstrMemo1.TrimEnd()
         Call subInit_HeadPanel()
         subInit_FuncPanel(mblnFkeyUse)
         Call subInit_Form()
@@ -141,7 +142,7 @@ Partial Public Class frmH2543LP
 
     Private Sub subFkey_Function()
         Dim intFor As Integer
-        For intFor = 1 To 24
+        For intFor = 1 To C_MAX_Fkey
             CntFP.mcntFPintF_FUNC(intFor) = mblnFkeyUse(intFor)
         Next
         Call CntFP.cntsubFP_Disp(1)
@@ -153,17 +154,17 @@ Partial Public Class frmH2543LP
         ' trigger input checks.
         mblnChk_Cancel = True  'fnc検索条件チェック内の処理を行わないようにする
         Call subInit_Control()
-        mblnFkeyUse(1) = True
-        mblnFkeyUse(3) = True 'クリア
-        mblnFkeyUse(5) = False
-        mblnFkeyUse(6) = False
-        mblnFkeyUse(7) = False
-        mblnFkeyUse(8) = False
-        mblnFkeyUse(12) = True
-        mblnFkeyUse(13) = False
+        mblnFkeyUse(C_F終了) = True
+        mblnFkeyUse(C_F中止) = True 'クリア
+        mblnFkeyUse(C_F印刷) = False
+        mblnFkeyUse(C_F即印刷) = False
+        mblnFkeyUse(C_FＰＤＦ) = False
+        mblnFkeyUse(C_FＣＳＶ) = False
+        mblnFkeyUse(C_F実行) = True
+        mblnFkeyUse(C_F担当) = False
         ' F17 (settings) is enabled only in AS/400 mode. This relies on mblnModeASP being set in
         ' Load before Shown calls this routine.
-        mblnFkeyUse(17) = If(mblnModeASP, False, True)     '運用モードがAS/400の場合、プラスボタンをONにする。
+        mblnFkeyUse(C_F設定) = If(mblnModeASP, False, True)     '運用モードがAS/400の場合、プラスボタンをONにする。
         Call subFkey_Function()
         mblnChk_Cancel = False
 
@@ -174,23 +175,23 @@ Partial Public Class frmH2543LP
 
         gudt検索条件 = New gudt検索条件Def
 
-        ' Only the numbers 3, 1 and 16 act here; the other values of the loop do nothing.
-        For intFor = 1 To 99
+        ' Only C_日付, C_店舗 and C_品番 act here; the other values of the loop do nothing.
+        For intFor = 1 To C_MAX_項目
             With Me
                 mblnChk_Cancel = True
                 Select Case intFor
-                    Case Is = 3
+                    Case Is = C_日付
                         ' Gives the first day of the current month. Dividing yyyyMMdd by 100 and
                         ' truncating drops the two day digits, then times 100 plus 1 sets the day
                         ' to 01.
                         .txt売上期間.Text = Format(CDate(Format(Int(CInt(Format(Today, "yyyyMMdd")) / 100) * 100 + 1, "0000/00/00")), "yyyy/MM/dd")  '当月1日
 
-                    Case Is = 1
+                    Case Is = C_店舗
                         gudt検索条件.strTENPO_CD = ""
                         gudt検索条件.strTENPO_NM = ""
                         .lbl選択件数_店舗.Text = "0件"
 
-                    Case Is = 16
+                    Case Is = C_品番
                         gudt検索条件.strHINBAN_CD = ""
                         gudt検索条件.strHINBAN_NM = ""
                         .lbl選択件数_品番.Text = "0件"
@@ -202,12 +203,12 @@ Partial Public Class frmH2543LP
         With Me
 
             '商品コード/品番
-            .rbn_商品コード.Checked = gudtラジオボックス項目Data(2).mblnchkNm1_Chk
-            .rbn_品番.Checked = gudtラジオボックス項目Data(2).mblnchkNm2_Chk
+            .rbn_商品コード.Checked = gudtラジオボックス項目Data(ctl_rdo_Dat.出力単位).mblnchkNm1_Chk
+            .rbn_品番.Checked = gudtラジオボックス項目Data(ctl_rdo_Dat.出力単位).mblnchkNm2_Chk
             '出力対象
-            .rbn_在庫あり.Checked = gudtラジオボックス項目Data(1).mblnchkNm1_Chk
-            .rbn_在庫なし.Checked = gudtラジオボックス項目Data(1).mblnchkNm2_Chk
-            .rbn_すべて.Checked = gudtラジオボックス項目Data(1).mblnchkNm3_Chk
+            .rbn_在庫あり.Checked = gudtラジオボックス項目Data(ctl_rdo_Dat.出力対象).mblnchkNm1_Chk
+            .rbn_在庫なし.Checked = gudtラジオボックス項目Data(ctl_rdo_Dat.出力対象).mblnchkNm2_Chk
+            .rbn_すべて.Checked = gudtラジオボックス項目Data(ctl_rdo_Dat.出力対象).mblnchkNm3_Chk
 
         End With
 
@@ -283,7 +284,7 @@ Partial Public Class frmH2543LP
         If e = False Then
             mblnChk_Cancel = False
             NnsTextBox.NnsTextBox.NnsExitCheckSh = True
-        ElseIf 1 = intI Or 3 = intI Or 13 = intI Then
+        ElseIf C_F終了 = intI Or C_F中止 = intI Or C_F担当 = intI Then
             NnsTextBox.NnsTextBox.NnsExitCheckSh = False
             mblnChk_Cancel = True
         End If
@@ -299,17 +300,17 @@ Partial Public Class frmH2543LP
         ' 備考      :
         '-------------------------------------------------------------------------------
         Select Case e
-            Case (1)
+            Case C_F終了
                 '終了 
                 Me.Close()
-            Case (3)
+            Case C_F中止
                 ' クリア
                 Call sub画面初期化()
                 CntFP.mcntFPstrMsg = ""
                 CntFP.cntsubFP_Disp(5)
                 Call subSetFocus_KeyControl()                   'KEY項目にフォーカスセット
 
-            Case (12)
+            Case C_F実行
                 '実行
 
                 If mblnDoubleAction Then Exit Sub       '2度押し禁止
@@ -334,7 +335,7 @@ Partial Public Class frmH2543LP
                 Call subSetFocus_KeyControl()                   'KEY項目にフォーカスセット
                 mblnDoubleAction = False
 
-            Case (17)
+            Case C_F設定
                 '設定イベント
                 Dim frm As frmH2543LP_設定 = New frmH2543LP_設定()
                 ' The settings dialog is modal, and the key panel and focus are restored only
@@ -372,7 +373,7 @@ Partial Public Class frmH2543LP
             gblnFlgGuidMsg残す = False
         Else
             ' Only the first ":" in the group box name is removed before the prompt is built.
-            CntFP.mcntFPstrMsg = Replace(gudtラジオボックス項目Data(2).mstrGbxNm.Trim, ":", "", 1) & "を選択してください。"      'メッセージ設定
+            CntFP.mcntFPstrMsg = Replace(gudtラジオボックス項目Data(ctl_rdo_Dat.出力単位).mstrGbxNm.Trim, ":", "", 1) & "を選択してください。"      'メッセージ設定
             CntFP.cntsubFP_Disp(5)
         End If
 
@@ -404,15 +405,15 @@ Partial Public Class frmH2543LP
     End Sub
 
     Private Sub btn選択_Click(sender As Object, e As EventArgs) Handles btn選択_店舗.Click, btn選択_品番.Click
-        ' Tag 1 is the store button and Tag 16 the item number button, the same numbers handled in
+        ' Tag C_店舗 is the store button and Tag C_品番 the item number button, the same numbers handled in
         ' subInit_Control. After the item choice, focus goes to F12 so that Enter runs the export.
         Select Case CInt(DirectCast(sender, Control).Tag)
-            Case 1
+            Case C_店舗
                 Call Sub店舗自由選択()
                 lbl選択件数_店舗.Text = gudt検索条件.intTenpo_Sel.ToString & "件"
                 Call Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 16
+            Case C_品番
                 Call Sub品番自由選択()
                 lbl選択件数_品番.Text = gudt検索条件.intHinban_Sel.ToString & "件"
                 CntFP.btn12.Focus()
@@ -533,25 +534,25 @@ Partial Public Class frmH2543LP
         Dim intItemCnt As Integer
 
         Dim strItemData As String = ""  '項目名出力データ 
-        For intItemCnt = 1 To 4
+        For intItemCnt = C_ヘッダー1 To C_ヘッダー4
             With gudt帳票ヘッダー項目Data(intItemCnt)
-                If intItemCnt <> 1 Then strItemData &= vbCrLf
+                If intItemCnt <> C_ヘッダー1 Then strItemData &= vbCrLf
                 Select Case intItemCnt
-                    Case Is = 1
+                    Case Is = C_ヘッダー1
                         strItemData &= .mstrHeaderNm1.Trim & "," & .mstrHeaderNm2.Trim & "," & .mstrHeaderNm3.Trim & "," & .mstrHeaderNm4.Trim _
                               & "," & .mstrHeaderNm5.Trim & "," & .mstrHeaderNm6.Trim & "," & .mstrHeaderNm7.Trim & "," & .mstrHeaderNm8.Trim _
                               & "," & .mstrHeaderNm9.Trim
 
-                    Case Is = 2
+                    Case Is = C_ヘッダー2
                         strItemData &= .mstrHeaderNm1.Trim & "," & .mstrHeaderNm2.Trim & "," & .mstrHeaderNm3.Trim & "," & .mstrHeaderNm4.Trim _
                               & "," & .mstrHeaderNm5.Trim & "," & .mstrHeaderNm6.Trim & "," & .mstrHeaderNm7.Trim & "," & .mstrHeaderNm8.Trim _
                               & "," & .mstrHeaderNm9.Trim
 
-                    Case Is = 3
+                    Case Is = C_ヘッダー3
                         strItemData &= .mstrHeaderNm1.Trim & "," & .mstrHeaderNm2.Trim & "," & .mstrHeaderNm3.Trim & "," & .mstrHeaderNm4.Trim _
                               & "," & .mstrHeaderNm5.Trim & "," & .mstrHeaderNm6.Trim & "," & .mstrHeaderNm7.Trim & "," & .mstrHeaderNm8.Trim
 
-                    Case Is = 4
+                    Case Is = C_ヘッダー4
                         strItemData &= "," & .mstrHeaderNm2.Trim & "," & .mstrHeaderNm3.Trim & "," & .mstrHeaderNm4.Trim & "," & .mstrHeaderNm5.Trim _
                               & "," & .mstrHeaderNm6.Trim
 

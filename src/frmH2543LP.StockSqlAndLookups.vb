@@ -479,7 +479,7 @@ Partial Public Class frmH2543LP
             Select Case intType
                 ' These types never open the dialog, and the method ends with the reset values.
                 Case 4, 10, 18, 20, 28
-                    If gudt項目Data(1).mintFlag = 1 Then
+                    If gudt項目Data(C_店舗).mintFlag = 1 Then
                     End If
                 Case Else
 
@@ -592,14 +592,14 @@ Partial Public Class frmH2543LP
         Dim intCntA As Integer
 
         '1:DROPDOWN 10:商品 11:品番
-        If gudt項目Data(16).mintFlag <> 10 And gudt項目Data(16).mintFlag <> 11 Then
+        If gudt項目Data(C_品番).mintFlag <> 10 And gudt項目Data(C_品番).mintFlag <> 11 Then
             Exit Sub
         End If
 
         Dim VC_frmSel As New mFrm品番選択
         With VC_frmSel
             ' "*" and ":" are stripped from the label, e.g. "*Item:" becomes "Item".
-            .mstr名称 = Replace(Replace(gudt項目Data(16).mstrName, "*", ""), ":", "")
+            .mstr名称 = Replace(Replace(gudt項目Data(C_品番).mstrName, "*", ""), ":", "")
             .mintBumon_Max = gudt検索条件.intHinban_Max
             .mintGroup_Max = gudt検索条件.intGroup_Max
             .mudtBUMON_SET = gudt検索条件.udtBUMON_SET

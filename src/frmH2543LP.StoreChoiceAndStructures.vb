@@ -20,11 +20,11 @@ Partial Public Class frmH2543LP
         ' other return, the codes, names, selection count and intTenpo_Max stay as they were.
         With gFrm店舗選択
             .gobjcommDB = gobjCommDB                        'データベース接クラス
-            .mint店舗選択 = gudt項目Data(1).mintFlag        '1:10店表示     2:20店表示　3:30店表示　4:全店表示
-            .mstr名称 = Replace(Replace(gudt項目Data(1).mstrName, "*", ""), ":", "")    '配列の:と*を除外する
+            .mint店舗選択 = gudt項目Data(C_店舗).mintFlag        '1:10店表示     2:20店表示　3:30店表示　4:全店表示
+            .mstr名称 = Replace(Replace(gudt項目Data(C_店舗).mstrName, "*", ""), ":", "")    '配列の:と*を除外する
             ' CInt throws OverflowException when the value is outside the Integer range.
-            .mintTenpo_S = CInt(gudt項目Data(1).mlngInitFrom)    '送られてきたデータの最低店
-            .mintTenpo_E = CInt(gudt項目Data(1).mlngInitTo)      '送られてきたデータの最高店
+            .mintTenpo_S = CInt(gudt項目Data(C_店舗).mlngInitFrom)    '送られてきたデータの最低店
+            .mintTenpo_E = CInt(gudt項目Data(C_店舗).mlngInitTo)      '送られてきたデータの最高店
             .mintTenpo_Max = gudt検索条件.intTenpo_Max      'DB登録最大店舗
             .gobjcommDB.mbln起動終了No_Log = True               '起動No、終了Noは記録しない
 

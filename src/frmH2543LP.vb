@@ -181,7 +181,7 @@ Partial Public Class frmH2543LP
     Private Sub subXml_to_項目Data()
         Dim strData() As String
 
-        gudt項目Data(0).mintHome = 14
+        gudt項目Data(ctl_lbl_Dat.タイトル).mintHome = 14
 
         strData = Split(mXml画面定義.Xmlタイトル, ",")
         sub各項目定義変換処理(strData, ctl_lbl_Dat.タイトル)
