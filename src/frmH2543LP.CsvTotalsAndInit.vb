@@ -84,16 +84,16 @@ Partial Public Class frmH2543LP
     Private Sub sub合計行出力()
 
         Dim wkStr As String = ""
-        Dim lngCnt As Integer
+        Dim intCnt As Integer
 
         '計(数）
         wkStr = ""
         ' Stores occupy indexes 1 to Length - 1, and index 0 is never read. With a one-element
         ' array the loop does nothing and only the overall block is written. The array must be
         ' allocated before this runs, or Length fails.
-        For lngCnt = 1 To mudtTenpoTotal.Length - 1
+        For intCnt = 1 To mudtTenpoTotal.Length - 1
 
-            If lngCnt = 1 Then
+            If intCnt = 1 Then
                 wkStr = wkStr & ",,,,"
             Else
                 wkStr = wkStr & ",,"
@@ -104,11 +104,11 @@ Partial Public Class frmH2543LP
             ' the result is appended. For example, purchases 10, transfers 3 and losses 1 write
             ' 14, not "1031". Parenthesising is harmless, but the sum must not be split into
             ' separate "&" terms.
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decSIR_KOSU + mudtTenpoTotal(lngCnt).decIDO_KOSU + mudtTenpoTotal(lngCnt).decLOS_KOSU
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decSIR_KOSU + mudtTenpoTotal(intCnt).decIDO_KOSU + mudtTenpoTotal(intCnt).decLOS_KOSU
             wkStr = wkStr & ","
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decURI_KOSU
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decURI_KOSU
             wkStr = wkStr & ",,,"
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decZAI_KOSU
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decZAI_KOSU
         Next
 
         ' The overall total block follows the last store block and uses the same seven-column
@@ -127,20 +127,20 @@ Partial Public Class frmH2543LP
 
         '計（受）
         wkStr = ""
-        For lngCnt = 1 To mudtTenpoTotal.Length - 1
+        For intCnt = 1 To mudtTenpoTotal.Length - 1
 
-            If lngCnt = 1 Then
+            If intCnt = 1 Then
                 wkStr = wkStr & ",,,,"
             Else
                 wkStr = wkStr & ",,"
             End If
             wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm2.Trim   '先頭  
             wkStr = wkStr & ","
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decSIR_UKEI + mudtTenpoTotal(lngCnt).decIDO_UKEI + mudtTenpoTotal(lngCnt).decLOS_UKEI
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decSIR_UKEI + mudtTenpoTotal(intCnt).decIDO_UKEI + mudtTenpoTotal(intCnt).decLOS_UKEI
             wkStr = wkStr & ","
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decURI_UKEI
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decURI_UKEI
             wkStr = wkStr & ",,,"
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decZAI_UKEI
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decZAI_UKEI
 
         Next
 
@@ -156,20 +156,20 @@ Partial Public Class frmH2543LP
 
         '計（伝）
         wkStr = ""
-        For lngCnt = 1 To mudtTenpoTotal.Length - 1
+        For intCnt = 1 To mudtTenpoTotal.Length - 1
 
-            If lngCnt = 1 Then
+            If intCnt = 1 Then
                 wkStr = wkStr & ",,,,"
             Else
                 wkStr = wkStr & ",,"
             End If
             wkStr = wkStr & gudt帳票ヘッダー項目Data(eHeader.ヘッダーC).mstrHeaderNm3.Trim   '先頭  
             wkStr = wkStr & ","
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decSIR_DKEI + mudtTenpoTotal(lngCnt).decIDO_DKEI + mudtTenpoTotal(lngCnt).decLOS_DKEI
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decSIR_DKEI + mudtTenpoTotal(intCnt).decIDO_DKEI + mudtTenpoTotal(intCnt).decLOS_DKEI
             wkStr = wkStr & ","
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decURI_DKEI
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decURI_DKEI
             wkStr = wkStr & ",,,"
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decZAI_DKEI
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decZAI_DKEI
 
         Next
         wkStr = wkStr & ",,"
@@ -184,9 +184,9 @@ Partial Public Class frmH2543LP
 
         '計（売上期間累計）
         wkStr = ""
-        For lngCnt = 1 To mudtTenpoTotal.Length - 1
+        For intCnt = 1 To mudtTenpoTotal.Length - 1
 
-            If lngCnt = 1 Then
+            If intCnt = 1 Then
                 wkStr = wkStr & ",,,,"
             Else
                 ' This row has fewer fields per block (label, empty, value). Five commas are
@@ -198,7 +198,7 @@ Partial Public Class frmH2543LP
             wkStr = wkStr & ",,"
             ' The subtraction likewise runs before concatenation. For example, a period cumulative
             ' of 5000 and a sales amount of 1200 write 3800.
-            wkStr = wkStr & mudtTenpoTotal(lngCnt).decURI_KIKAN_URKEI - mudtTenpoTotal(lngCnt).decURI_DKEI
+            wkStr = wkStr & mudtTenpoTotal(intCnt).decURI_KIKAN_URKEI - mudtTenpoTotal(intCnt).decURI_DKEI
 
         Next
         ' As with the store blocks, five commas keep the overall cumulative label in the

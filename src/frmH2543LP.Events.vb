@@ -35,7 +35,7 @@ Partial Public Class frmH2543LP
     Private Sub subCommand_処理()
 
     End Sub
-    Private Sub frmMT2540_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmH2543LP_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         '[************ = psb共通終了 ** Start ****************************] 
         gobjCommDB.Xml初期設定.Xml担当者 = Format(glngIni担当者, "00000")
@@ -69,7 +69,7 @@ Partial Public Class frmH2543LP
 
     End Sub
 
-    Private Sub frmMT2540_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmH2543LP_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         gstrVER = "Ver " & Me.ProductVersion
         gstrAPL_PATH = Application.StartupPath
@@ -110,10 +110,10 @@ Partial Public Class frmH2543LP
         Call subInit_Form()
 
         mblnModeASP = False
-        Dim フォーム As FileVersionInfo = FileVersionInfo.GetVersionInfo(gstrAPL_PATH & "\clsCommDB.dll")  'コンパイル情報を取得
+        Dim バージョン情報 As FileVersionInfo = FileVersionInfo.GetVersionInfo(gstrAPL_PATH & "\clsCommDB.dll")  'コンパイル情報を取得
         ' ASP mode needs both conditions: the clsCommDB.dll version, with its dots dropped and its
         ' digits read as one number, must be 2050 or more, and the system type must be 1.
-        If Val(フォーム.ProductVersion.Replace(".", "")) >= 2050.0 Then
+        If Val(バージョン情報.ProductVersion.Replace(".", "")) >= 2050.0 Then
             If gobjCommDB.gintSYS_TYPE = 1 Then
                 mblnModeASP = True
             End If
@@ -130,7 +130,7 @@ Partial Public Class frmH2543LP
 
     End Sub
 
-    Private Sub frmMT2540_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub frmH2543LP_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Call CntHP.mcntHP_Disp()  'フォーム出現時のヘッダーのモード表示
         Call subFkey_Function()
         Call sub画面初期化()
@@ -231,7 +231,7 @@ Partial Public Class frmH2543LP
 
     End Sub
 
-    Private Sub frmMT2540_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmH2543LP_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Select Case e.KeyCode
 
@@ -268,7 +268,7 @@ Partial Public Class frmH2543LP
 
     End Sub
 
-    Private Sub frmMT2540_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub frmH2543LP_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Select Case e.KeyCode
             Case Keys.ShiftKey                      'Shift(NumericUpDown値減少)
                 Call CntFP.cntsubFP_Disp(1)
@@ -355,7 +355,7 @@ Partial Public Class frmH2543LP
     ''' The control's Tag is the index into gudt項目Data for its guide message. gblnFlgGuidMsg残す keeps
     ''' the current message for one focus change only and is then cleared.
     ''' </summary>
-    Private Sub HeddaControl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub HeaderControl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
             Handles txt売上期間.GotFocus, btn選択_品番.GotFocus, btn選択_店舗.GotFocus
         If gblnFlgGuidMsg残す Then                  'メッセージを残す場合
             gblnFlgGuidMsg残す = False
@@ -366,7 +366,7 @@ Partial Public Class frmH2543LP
 
     End Sub
 
-    Private Sub HeddaControl_GotFocus_3(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub rbn出力単位_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
             Handles rbn_品番.GotFocus, rbn_商品コード.GotFocus
 
         If gblnFlgGuidMsg残す Then                  'メッセージを残す場合

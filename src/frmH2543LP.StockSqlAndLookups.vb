@@ -23,9 +23,9 @@ Partial Public Class frmH2543LP
         ' when bln商品コード単位 is True. It counts stock at the zen_tana stocktake date plus later
         ' movements up to int売上期間. Stores absent from zen_tana produce no rows.
         Dim strSQL As String
-        Dim Urid_Tnk As String
+        Dim strSQL_uriage_kikan As String
         ' The Integer becomes its plain digit text here, e.g. 12345 becomes "12345".
-        Urid_Tnk = gudt検索条件.int売上期間
+        strSQL_uriage_kikan = gudt検索条件.int売上期間
         strSQL = ""
         strSQL = strSQL & "(                                                                                " & vbCrLf
         ' A SQL "--" comment runs to the end of its line, so every fragment must keep its trailing
@@ -113,10 +113,10 @@ Partial Public Class frmH2543LP
         strSQL = strSQL & "                     AND  ls.JAN      =  tr.JAN                                  " & vbCrLf
         strSQL = strSQL & "                 )                                                               " & vbCrLf
         strSQL = strSQL & "        WHERE  tr.S_DATE   >  zn.TAN_DATE                                        " & vbCrLf
-        ' Urid_Tnk goes into the SQL as bare, unquoted text, so int売上期間 must be a number
+        ' strSQL_uriage_kikan goes into the SQL as bare, unquoted text, so int売上期間 must be a number
         ' comparable with S_DATE. The IDOTZ and URTZM branches repeat the same bound and must
         ' change with it.
-        strSQL = strSQL & "          AND  tr.S_DATE   <= " & Urid_Tnk & vbCrLf
+        strSQL = strSQL & "          AND  tr.S_DATE   <= " & strSQL_uriage_kikan & vbCrLf
         strSQL = strSQL & "          AND  tr.DELDATE  =  0                                                  " & vbCrLf
         ' Only these KUBN codes are counted. Each branch has its own list, and a code missing from
         ' a list is ignored for that table.
@@ -146,7 +146,7 @@ Partial Public Class frmH2543LP
         strSQL = strSQL & "                     AND  ls.JAN      =  tr.JAN                                  " & vbCrLf
         strSQL = strSQL & "                 )                                                               " & vbCrLf
         strSQL = strSQL & "        WHERE  tr.S_DATE   >  zn.TAN_DATE                                        " & vbCrLf
-        strSQL = strSQL & "          AND  tr.S_DATE   <= " & Urid_Tnk & vbCrLf
+        strSQL = strSQL & "          AND  tr.S_DATE   <= " & strSQL_uriage_kikan & vbCrLf
         strSQL = strSQL & "          AND  tr.DELDATE  =  0                                                  " & vbCrLf
         strSQL = strSQL & "          AND  tr.KUBN       IN (1, 2, 11, 12, 51)                               " & vbCrLf
         strSQL = strSQL & "        GROUP BY ls.KAISYA, ls.TENPO, ls.JAN                                     " & vbCrLf
@@ -175,7 +175,7 @@ Partial Public Class frmH2543LP
         strSQL = strSQL & "                     AND  ls.JAN      =  tr.JAN                                  " & vbCrLf
         strSQL = strSQL & "                 )                                                               " & vbCrLf
         strSQL = strSQL & "        WHERE  tr.S_DATE   >  zn.TAN_DATE                                        " & vbCrLf
-        strSQL = strSQL & "          AND  tr.S_DATE   <= " & Urid_Tnk & vbCrLf
+        strSQL = strSQL & "          AND  tr.S_DATE   <= " & strSQL_uriage_kikan & vbCrLf
         strSQL = strSQL & "          AND  tr.DELDATE  =  0                                                  " & vbCrLf
         strSQL = strSQL & "          AND  tr.KUBN       IN(1, 11, 2, 12)                                    " & vbCrLf
         strSQL = strSQL & "        GROUP BY ls.KAISYA, ls.TENPO, ls.JAN                                     " & vbCrLf
@@ -374,14 +374,14 @@ Partial Public Class frmH2543LP
         ' Opens the gFrmMs_Get lookup and returns the chosen code, or -1 when mblnOutFlag is not
         ' set. A negative intMaster opens the master with the same absolute number. The sign is
         ' used only for the focus decision after the dialog closes.
-        Dim VC_ReturnCD As Long
+        Dim lngReturnCD As Long
 
         ' Assigning this Integer 0 to the Boolean flags gives False.
         Const signCondition As Integer = 0
         Const constCond_Na As String = ""
         Const constCond_Na2 As String = ""
         Const constHeight As Integer = 500
-        VC_ReturnCD = -1
+        lngReturnCD = -1
 
         With gFrmMs_Get
             ' Every input is reset on each call, so ranges or names set by an earlier lookup do
@@ -443,7 +443,7 @@ Partial Public Class frmH2543LP
                         Call SelectNextControl(ActiveControl, True, True, True, True)
                 End Select
 
-                VC_ReturnCD = .mlngOutCD
+                lngReturnCD = .mlngOutCD
 
                 If lblNM IsNot Nothing Then
                     ' TrimEnd drops trailing blanks from the name. The label is left untouched
@@ -453,7 +453,7 @@ Partial Public Class frmH2543LP
             End If
         End With
 
-        Return VC_ReturnCD
+        Return lngReturnCD
     End Function
 
     '********************************************************************************
@@ -596,8 +596,8 @@ Partial Public Class frmH2543LP
             Exit Sub
         End If
 
-        Dim VC_frmSel As New mFrm品番選択
-        With VC_frmSel
+        Dim frmSel As New mFrm品番選択
+        With frmSel
             ' "*" and ":" are stripped from the label, e.g. "*Item:" becomes "Item".
             .mstr名称 = Replace(Replace(gudt項目Data(C_品番).mstrName, "*", ""), ":", "")
             .mintBumon_Max = gudt検索条件.intHinban_Max
