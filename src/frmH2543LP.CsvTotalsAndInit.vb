@@ -278,7 +278,7 @@ Partial Public Class frmH2543LP
     Private Function fncRowValDec(ByVal rowData As DataRow, ByVal strName As String) As Decimal
 
         If IsDBNull(rowData.Item(strName)) Then
-            fncRowValDec = CDec(0)
+            fncRowValDec = 0
         Else
             ' Null gives 0. Any other value must convert to Decimal or CDec throws.
             fncRowValDec = CDec(rowData.Item(strName))

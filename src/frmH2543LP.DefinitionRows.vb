@@ -34,7 +34,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ１表示位置Y（11）
             .mintchkNm1_Y = CInt(strData(9))
             'ﾁｪｯｸﾎﾞｯｸｽ１名称（12）
-            .mstrchkNm1 = CStr(strData(10)).Trim
+            .mstrchkNm1 = strData(10).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ２使うフラグ(13)
             .mblnchkNm2Flag = CBool(strData(11))
@@ -43,7 +43,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ２表示位置Y（15）
             .mintchkNm2_Y = CInt(strData(13))
             'ﾁｪｯｸﾎﾞｯｸｽ２名称（16）
-            .mstrchkNm2 = CStr(strData(14)).Trim
+            .mstrchkNm2 = strData(14).Trim
 
             '↓応急対応(iniファイルになかったため)
             'ﾁｪｯｸﾎﾞｯｸｽ３使うフラグ(17)
@@ -53,7 +53,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ３表示位置Y（19）
             .mintchkNm3_Y = CInt(strData(17))
             'ﾁｪｯｸﾎﾞｯｸｽ３名称（20）
-            .mstrchkNm3 = CStr(strData(18)).Trim
+            .mstrchkNm3 = strData(18).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ４使うフラグ(21)
             .mblnchkNm4Flag = CBool(strData(19))
@@ -62,7 +62,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ４表示位置Y（23）
             .mintchkNm4_Y = CInt(strData(21))
             'ﾁｪｯｸﾎﾞｯｸｽ４名称（24）
-            .mstrchkNm4 = CStr(strData(22)).Trim
+            .mstrchkNm4 = strData(22).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ５使うフラグ(25)
             .mblnchkNm5Flag = CBool(strData(23))
@@ -71,7 +71,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ５表示位置Y（27）
             .mintchkNm5_Y = CInt(strData(25))
             'ﾁｪｯｸﾎﾞｯｸｽ５名称（28）
-            .mstrchkNm5 = CStr(strData(26)).Trim
+            .mstrchkNm5 = strData(26).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ６使うフラグ(29)
             .mblnchkNm6Flag = CBool(strData(27))
@@ -80,7 +80,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ６表示位置Y（31）
             .mintchkNm6_Y = CInt(strData(29))
             'ﾁｪｯｸﾎﾞｯｸｽ６名称（32）
-            .mstrchkNm6 = CStr(strData(30)).Trim
+            .mstrchkNm6 = strData(30).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ７使うフラグ(33)
             .mblnchkNm7Flag = CBool(strData(31))
@@ -89,7 +89,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ７表示位置Y（35）
             .mintchkNm7_Y = CInt(strData(33))
             'ﾁｪｯｸﾎﾞｯｸｽ７名称（36）
-            .mstrchkNm7 = CStr(strData(34)).Trim
+            .mstrchkNm7 = strData(34).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ８使うフラグ(37)
             .mblnchkNm8Flag = CBool(strData(35))
@@ -98,7 +98,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ８表示位置Y（39）
             .mintchkNm8_Y = CInt(strData(37))
             'ﾁｪｯｸﾎﾞｯｸｽ８名称（40）
-            .mstrchkNm8 = CStr(strData(38)).Trim
+            .mstrchkNm8 = strData(38).Trim
 
             'チェックボックス初期状態（ｸﾞﾙｰﾌﾟﾎﾞｯｸｽ内にﾁｪｯｸｸﾞﾙｰﾌﾟが存在するため）
             If CInt(strData(7)) = 2 Then
@@ -170,7 +170,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ１表示位置Y（11）
             .mintchkNm1_Y = CInt(strData(9))
             'ﾁｪｯｸﾎﾞｯｸｽ１名称（12）
-            .mstrchkNm1 = CStr(strData(10)).Trim
+            .mstrchkNm1 = strData(10).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ２使うフラグ(13)
             .mblnchkNm2Flag = CBool(strData(11))
@@ -179,7 +179,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ２表示位置Y（15）
             .mintchkNm2_Y = CInt(strData(13))
             'ﾁｪｯｸﾎﾞｯｸｽ２名称（16）
-            .mstrchkNm2 = CStr(strData(14)).Trim
+            .mstrchkNm2 = strData(14).Trim
 
             '↓応急対応(iniファイルになかったため)
             'ﾁｪｯｸﾎﾞｯｸｽ３使うフラグ(17)
@@ -189,7 +189,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ３表示位置Y（19）
             .mintchkNm3_Y = CInt(strData(17))
             'ﾁｪｯｸﾎﾞｯｸｽ３名称（20）
-            .mstrchkNm3 = CStr(strData(18)).Trim
+            .mstrchkNm3 = strData(18).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ４使うフラグ(21)
             .mblnchkNm4Flag = CBool(strData(19))
@@ -198,7 +198,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ４表示位置Y（23）
             .mintchkNm4_Y = CInt(strData(21))
             'ﾁｪｯｸﾎﾞｯｸｽ４名称（24）
-            .mstrchkNm4 = CStr(strData(22)).Trim
+            .mstrchkNm4 = strData(22).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ５使うフラグ(25)
             .mblnchkNm5Flag = CBool(strData(23))
@@ -207,7 +207,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ５表示位置Y（27）
             .mintchkNm5_Y = CInt(strData(25))
             'ﾁｪｯｸﾎﾞｯｸｽ５名称（28）
-            .mstrchkNm5 = CStr(strData(26)).Trim
+            .mstrchkNm5 = strData(26).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ６使うフラグ(29)
             .mblnchkNm6Flag = CBool(strData(27))
@@ -216,7 +216,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ６表示位置Y（31）
             .mintchkNm6_Y = CInt(strData(29))
             'ﾁｪｯｸﾎﾞｯｸｽ６名称（32）
-            .mstrchkNm6 = CStr(strData(30)).Trim
+            .mstrchkNm6 = strData(30).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ７使うフラグ(33)
             .mblnchkNm7Flag = CBool(strData(31))
@@ -225,7 +225,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ７表示位置Y（35）
             .mintchkNm7_Y = CInt(strData(33))
             'ﾁｪｯｸﾎﾞｯｸｽ７名称（36）
-            .mstrchkNm7 = CStr(strData(34)).Trim
+            .mstrchkNm7 = strData(34).Trim
 
             'ﾁｪｯｸﾎﾞｯｸｽ８使うフラグ(37)
             .mblnchkNm8Flag = CBool(strData(35))
@@ -234,7 +234,7 @@ Partial Public Class frmH2543LP
             'ﾁｪｯｸﾎﾞｯｸｽ８表示位置Y（39）
             .mintchkNm8_Y = CInt(strData(37))
             'ﾁｪｯｸﾎﾞｯｸｽ８名称（40）
-            .mstrchkNm8 = CStr(strData(38)).Trim
+            .mstrchkNm8 = strData(38).Trim
 
             'チェックボックス初期状態（ｸﾞﾙｰﾌﾟﾎﾞｯｸｽ内にﾁｪｯｸｸﾞﾙｰﾌﾟが存在するため）
             If CInt(strData(7)) = 2 Then
@@ -317,7 +317,7 @@ Partial Public Class frmH2543LP
                 ' another slot would have its values go through CLng.
                 .mstrInitFrom = strData(13)
                 ' Only the To value is trimmed, so a padded From value keeps its spaces.
-                .mstrInitTo = CStr(strData(14)).Trim
+                .mstrInitTo = strData(14).Trim
             Else
                 ' CLng throws on blank text and rounds fractions half to even, so "2.5" becomes 2
                 ' and "3.5" becomes 4.
