@@ -2,7 +2,7 @@ Imports Frm店舗選択
 Imports Frm品番選択
 
 ''' <summary>
-''' J2-J4, J6, J8, J9: choosing the stores and item numbers, the keys, the calendar and 設定.
+''' Choosing the stores and item numbers, the keys, the calendar and 設定.
 ''' </summary>
 Public Class ConditionTests
 

@@ -2,7 +2,7 @@ Imports System.Text
 Imports clsCommDB
 
 ''' <summary>
-''' J5 export (F12 実行): the CSV of sell-through per product (or item number), store by store and
+''' Export (F12 実行): the CSV of sell-through per product (or item number), store by store and
 ''' for all stores, with the four total lines; the empty result and a cancelled save dialog.
 ''' </summary>
 Public Class ExportTests

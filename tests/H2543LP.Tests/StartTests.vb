@@ -1,7 +1,7 @@
 Imports System.Text
 
 ''' <summary>
-''' J1 start: settings, database, system master and options, the screen definition, the window.
+''' The start: settings, database, system master and options, the screen definition, the window.
 ''' </summary>
 Public Class StartTests
 
@@ -77,7 +77,7 @@ Public Class StartTests
     End Sub
 
     ''' <summary>
-    ''' J7 exit (F1): the staff, level and last CSV folder go back into the settings file.
+    ''' Exit (F1): the staff, level and last CSV folder go back into the settings file.
     ''' </summary>
     <Fact>
     Public Sub Exit_SavesTheSettings()
