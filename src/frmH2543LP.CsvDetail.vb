@@ -383,7 +383,7 @@ NextRowindex:
             strData = strData & ","
             strData = strData & udtEditData.decURI_KOSU
 
-            '荒利率
+            'ﾌﾟﾛﾊﾟｰ消化率
             strData = strData & ","
             ' A zero denominator leaves the field empty. Decimal division by zero would throw.
             If udtEditData.decSIR_BH_KOSU + udtEditData.decIDO_BH_KOSU + udtEditData.decBLS_KOSU = 0 Then
@@ -403,7 +403,7 @@ NextRowindex:
 
             'stat追加20160420
             strData = strData & ","
-            '客数値入率
+            '消化率
             If udtEditData.decSIR_KOSU + udtEditData.decIDO_KOSU + udtEditData.decLOS_KOSU = 0 Then
             Else
                 ' This is sales / (stock + sales) × 100. Example: sales 5, stock 15 gives

@@ -8,7 +8,7 @@ Partial Public Class frmH2543LP
 
 #Region "メソッド"
     ''' <summary>
-    ''' 対象データ取得( 棚卸原価明細表ワークテーブルに登録 )
+    ''' 対象データ取得( gdtbMainに読込 )
     ''' </summary>
     ''' <returns>True  ：処理正常
     '''          False ：処理異常</returns>
