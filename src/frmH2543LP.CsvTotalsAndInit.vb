@@ -122,7 +122,7 @@ Partial Public Class frmH2543LP
         wkStr = wkStr & ",,,"
         wkStr = wkStr & mudtAllTotal.decZAI_KOSU
         ' Each of the four total rows is written as soon as it is built. The order count, receipt,
-        ' slip, cumulative matches the labels Nm1 to Nm4 of header item 3.
+        ' slip, cumulative matches the labels Nm1 to Nm4 of ヘッダーC.
         gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkStr)
 
         '計（受）
